@@ -64,7 +64,7 @@ Friend Class About
 			LabelCopyright.Text = "Copyright 1999-2013 BelvaRen Controls, Inc."
 			
 			' A level matching none of these leaves the title unchanged.
-			If My.Forms.Main.RegistrationLevel = Main.RegistrationType.Evaluation Then
+			If My.Forms.Main.RegistrationLevel = Main.RegistrationType.Lite Then
 				LabelTitle.Text = "BelvaRen Controls SAMlite"
 			ElseIf My.Forms.Main.RegistrationLevel = Main.RegistrationType.Standard Then 
 				LabelTitle.Text = "BelvaRen Controls SAM"
@@ -75,7 +75,7 @@ Friend Class About
 			End If
 			
 			' Any level above Evaluation counts as registered; an empty RegName omits the name.
-			If My.Forms.Main.RegistrationLevel > Main.RegistrationType.Evaluation Then
+			If My.Forms.Main.RegistrationLevel > Main.RegistrationType.Lite Then
 				If Not My.Forms.Main.RegName = "" Then
 					RegInfo.Text = "Registered to " & My.Forms.Main.RegName
 				Else

@@ -1,0 +1,132 @@
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The program as its own start runs it: My.Forms.Main under a message loop on a UI thread of its
+''' own, in the working folder Folder. The test acts as a user would, with xdotool's mouse and keys
+''' on the display, and reads the controls through Invoke.
+''' </summary>
+Public Class Program
+    Implements IDisposable
+
+    Public Shared Folder As String
+    Public Form As FenriNix.Main
+    Private ReadOnly UiThread As Thread
+
+    ''' <summary>A new empty working folder, and no registry values left from an earlier run.</summary>
+    Public Shared Sub Reset()
+        Folder = IO.Path.Combine(IO.Path.GetTempPath(), "fenrinix-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Folder)
+        Environment.CurrentDirectory = Folder
+        For Each key In {"Software\DrareFen", "Software\BelvaRen"}
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(key, False)
+        Next
+    End Sub
+
+    Public Sub New(Optional brand As FenriNix.Main.BrandType = FenriNix.Main.BrandType.ELRANO)
+        If Folder Is Nothing Then Reset()
+        Dim shown As New ManualResetEventSlim()
+        UiThread = New Thread(Sub()
+                                  Form = FenriNix.My.MyProject.Forms.Main
+                                  Form.Brand = brand
+                                  AddHandler Form.Shown, Sub() shown.Set()
+                                  Application.Run(Form)
+                                  ' The process of a real start ends here, and its other windows with it.
+                                  For Each other In Application.OpenForms.Cast(Of Form).ToArray()
+                                      other.Close()
+                                  Next
+                              End Sub)
+        UiThread.IsBackground = True
+        UiThread.Start()
+        If Not shown.Wait(60000) Then Throw New TimeoutException("The main window did not show.")
+        Thread.Sleep(300)
+    End Sub
+
+    Public Function Ui(Of T)(f As Func(Of T)) As T
+        Return CType(Form.Invoke(f), T)
+    End Function
+
+    ''' <summary>The two LCD lines, trimmed and joined by "|".</summary>
+    Public Function Lcd() As String
+        Return Ui(Function() Form.UIDisplayListBox.Items(0).ToString.Trim & "|" & Form.UIDisplayListBox.Items(1).ToString.Trim)
+    End Function
+
+    ''' <summary>Clicks the middle of a control with the mouse.</summary>
+    Public Sub Click(c As Control, Optional button As Integer = 1)
+        Dim p As Point = Ui(Function() c.PointToScreen(New Point(c.Width \ 2, c.Height \ 2)))
+        Xdo("mousemove", p.X, p.Y, "click", button)
+        Thread.Sleep(300)
+    End Sub
+
+    ''' <summary>Types keys into the window under the mouse, e.g. Keys("Down", "Return").</summary>
+    Public Shared Sub Keys(ParamArray names() As Object)
+        Xdo("key", "--delay", 100, names)
+    End Sub
+
+    Public Shared Sub Type(text As String)
+        Xdo("type", "--delay", 50, text)
+    End Sub
+
+    Public Shared Sub Xdo(ParamArray args() As Object)
+        Dim words As New List(Of String)
+        For Each a In args
+            If TypeOf a Is Object() Then
+                For Each b In CType(a, Object())
+                    words.Add(b.ToString)
+                Next
+            Else
+                words.Add(a.ToString)
+            End If
+        Next
+        Dim p = Process.Start(New ProcessStartInfo("xdotool", String.Join(" ", words.Select(Function(w) """" & w & """"))) With {.UseShellExecute = False})
+        p.WaitForExit()
+    End Sub
+
+    ''' <summary>Polls until f is true, or fails after the given seconds.</summary>
+    Public Shared Sub WaitFor(f As Func(Of Boolean), what As String, Optional seconds As Integer = 20)
+        Dim limit = Now.AddSeconds(seconds)
+        While Not f()
+            If Now > limit Then Throw New TimeoutException("Waited in vain for " & what)
+            Thread.Sleep(100)
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' Waits for the window with this title to open (a message box or a dialog), and returns it.
+    ''' </summary>
+    Public Shared Function Window(title As String, Optional seconds As Integer = 20) As Form
+        Dim found As Form = Nothing
+        WaitFor(Function()
+                    found = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.Text = title)
+                    Return found IsNot Nothing
+                End Function, "the window """ & title & """", seconds)
+        Thread.Sleep(300)
+        Return found
+    End Function
+
+    ''' <summary>
+    ''' Waits for a message box with this caption, presses Return on it as a user would, and
+    ''' returns its text.
+    ''' </summary>
+    Public Shared Function Answer(caption As String, Optional seconds As Integer = 20) As String
+        Dim box = Window(caption, seconds)
+        Dim text = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+        Press(box, "Return")
+        Return text
+    End Function
+
+    ''' <summary>Gives a window the keyboard focus, presses keys on it and waits for it to close.</summary>
+    Public Shared Sub Press(w As Form, ParamArray keyNames() As Object)
+        Dim title = CStr(w.Invoke(Function() w.Text))
+        Xdo("search", "--name", "^" & title & "$", "windowfocus", "--sync")
+        Xdo("key", "--delay", 100, keyNames)
+        WaitFor(Function() Not Application.OpenForms.Cast(Of Form).Contains(w), "the window """ & title & """ to close")
+    End Sub
+
+    ''' <summary>Closes the program as a user would close its window, and waits for it to end.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Form.BeginInvoke(New Action(AddressOf Form.Close))
+        If Not UiThread.Join(30000) Then Throw New TimeoutException("The program did not close.")
+    End Sub
+End Class
