@@ -1066,7 +1066,7 @@ Public Class Main
                 DeviceCode = ReadListItemStr(1)
                 Input(1, DeviceVersion)
                 Input(1, DeviceCommVersion)
-                PLHeaderSourceText = "Source: File ..\" & OpenFileDialog1.FileName.Substring(OpenFileDialog1.FileName.LastIndexOf("\") + 1)
+                PLHeaderSourceText = "Source: File ..\" & OpenFileDialog1.FileName.Substring(OpenFileDialog1.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
                 PLHeaderSourceToolTip = "Source: File " & OpenFileDialog1.FileName
                 PLHeaderChanged = True
                 ' Every field after the comm version is one hex line, read until end of file. Its
@@ -1079,7 +1079,7 @@ Public Class Main
                 ReadDataHexCount = ReadDataIndex
                 ' The folder of the opened file becomes the start folder for the next open or save
                 ' dialog.
-                IniFolder = OpenFileDialog1.FileName.Remove(OpenFileDialog1.FileName.LastIndexOf("\"))
+                IniFolder = OpenFileDialog1.FileName.Remove(OpenFileDialog1.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar))
                 FileClose(1)
                 PLWriteButton.Enabled = True
                 If Brand = BrandType.BelvaRen Then
@@ -1176,7 +1176,7 @@ Public Class Main
                     FileClose(1)
                     DisplayLine(0) = "      SAVE"
                     DisplayLine(1) = "    COMPLETE"
-                    IniFolder = SaveFileDialog1.FileName.Remove(SaveFileDialog1.FileName.LastIndexOf("\"))
+                    IniFolder = SaveFileDialog1.FileName.Remove(SaveFileDialog1.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar))
                 Else
                     DisplayLine(0) = "   SAVE FILE"
                     DisplayLine(1) = "   CANCELLED"
