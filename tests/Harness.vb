@@ -59,6 +59,53 @@ Public Class Program
         Thread.Sleep(300)
     End Sub
 
+    ''' <summary>
+    ''' Opens the Select Port list, which scans the ports, and returns its entries once the scan is done.
+    ''' </summary>
+    Public Function Scan() As String()
+        Dim combo = Form.PortComboBox
+        Dim p As Point = Ui(Function() combo.PointToScreen(New Point(combo.Width - 8, combo.Height \ 2)))
+        Dim scans = 0
+        Dim count As EventHandler = Sub() scans += 1
+        AddHandler combo.DropDown, count
+        ' Under Mono the first click scans but leaves the list closed: a user clicks again.
+        For attempt = 1 To 3
+            Dim before = scans
+            Xdo("mousemove", p.X, p.Y, "click", 1)
+            WaitFor(Function() scans > before, "the scan to end", 60)
+            Thread.Sleep(500)
+            If Ui(Function() combo.DroppedDown) Then Exit For
+        Next
+        RemoveHandler combo.DropDown, count
+        Return Ui(Function() combo.Items.Cast(Of Object).Select(Function(i) i.ToString).ToArray())
+    End Function
+
+    ''' <summary>Clicks an entry of the open Select Port list.</summary>
+    Public Sub Choose(index As Integer)
+        Dim combo = Form.PortComboBox
+        Dim p As Point = Ui(Function() combo.PointToScreen(New Point(combo.Width \ 2, combo.Height + combo.ItemHeight * index + combo.ItemHeight \ 2 + 2)))
+        Xdo("mousemove", p.X, p.Y, "click", 1)
+        Thread.Sleep(500)
+    End Sub
+
+    ''' <summary>Waits until the LCD shows these two lines, joined by "|".</summary>
+    Public Sub WaitForLcd(expected As String, Optional seconds As Integer = 10)
+        Dim last = ""
+        Try
+            WaitFor(Function()
+                        last = Lcd()
+                        Return last = expected
+                    End Function, "the LCD to show " & expected, seconds)
+        Catch ex As TimeoutException
+            Throw New TimeoutException(ex.Message & "; it shows " & last)
+        End Try
+    End Sub
+
+    ''' <summary>The settings list, one "name=setting" a row.</summary>
+    Public Function List() As String()
+        Return Ui(Function() Form.ParameterListView.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(0).Text & "=" & i.SubItems(1).Text).ToArray())
+    End Function
+
     ''' <summary>Types keys into the window under the mouse, e.g. Keys("Down", "Return").</summary>
     Public Shared Sub Keys(ParamArray names() As Object)
         Xdo("key", "--delay", 100, names)

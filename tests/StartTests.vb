@@ -40,14 +40,14 @@ Public Class StartTests
             Assert.Equal("Not Registered", app.Ui(Function() about.RegInfo.Text))
             app.Click(about.RegisterButton)
             Dim reg = CType(Program.Window("Registration"), FenriNix.Registration)
-            For Each entry In {(reg.RegNameTextBox, "Ann Smith"), (reg.RegCompanyTextBox, "Acme"), (reg.RegCodeTextBox, "WRONG-CODE")}
+            For Each entry In {(reg.RegNameTextBox, "ann smith"), (reg.RegCompanyTextBox, "acme"), (reg.RegCodeTextBox, "WRONG-CODE")}
                 app.Click(entry.Item1)
                 Program.Type(entry.Item2)
             Next
             app.Click(reg.OKButton)
             Assert.StartsWith("Registration code not valid.", Program.Answer("Registration Results"))
             Assert.Equal("Not Registered", app.Ui(Function() about.RegInfo.Text))
-            Assert.Equal("Ann Smith|Acme|BelvaRen SAMlite", app.Ui(Function() app.Form.RegName & "|" & app.Form.RegCompany & "|" & app.Form.Text))
+            Assert.Equal("ann smith|acme|BelvaRen SAMlite", app.Ui(Function() app.Form.RegName & "|" & app.Form.RegCompany & "|" & app.Form.Text))
         End Using
     End Sub
 End Class

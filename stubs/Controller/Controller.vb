@@ -21,6 +21,7 @@ Module Controller
         Dim deviceCode = args(1), commVersion = args(2)
         Port = New IO.Ports.SerialPort(args(0), 2400)
         Port.Open()
+        Console.WriteLine("ready")
         Dim writeFrame As Text.StringBuilder = Nothing
         Do
             Dim received = Port.ReadExisting()
