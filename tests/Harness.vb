@@ -115,7 +115,7 @@ Public Class Program
         Xdo("type", "--delay", 50, text)
     End Sub
 
-    Public Shared Sub Xdo(ParamArray args() As Object)
+    Public Shared Function Xdo(ParamArray args() As Object) As String
         Dim words As New List(Of String)
         For Each a In args
             If TypeOf a Is Object() Then
@@ -126,9 +126,12 @@ Public Class Program
                 words.Add(a.ToString)
             End If
         Next
-        Dim p = Process.Start(New ProcessStartInfo("xdotool", String.Join(" ", words.Select(Function(w) """" & w & """"))) With {.UseShellExecute = False})
+        Dim p = Process.Start(New ProcessStartInfo("xdotool", String.Join(" ", words.Select(Function(w) """" & w & """"))) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim output = p.StandardOutput.ReadToEnd()
         p.WaitForExit()
-    End Sub
+        Return output
+    End Function
 
     ''' <summary>Polls until f is true, or fails after the given seconds.</summary>
     Public Shared Sub WaitFor(f As Func(Of Boolean), what As String, Optional seconds As Integer = 20)
@@ -168,7 +171,7 @@ Public Class Program
         Dim title = CStr(w.Invoke(Function() w.Text))
         Xdo("search", "--name", "^" & title & "$", "windowfocus", "--sync")
         Xdo("key", "--delay", 100, keyNames)
-        WaitFor(Function() Not Application.OpenForms.Cast(Of Form).Contains(w), "the window """ & title & """ to close")
+        WaitFor(Function() Xdo("search", "--onlyvisible", "--name", "^" & title & "$") = "", "the window """ & title & """ to close")
     End Sub
 
     ''' <summary>Closes the program as a user would close its window, and waits for it to end.</summary>
