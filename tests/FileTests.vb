@@ -8,7 +8,7 @@ Public Class FileTests
     ''' <summary>Types a path into the open file dialog with this title and presses Return.</summary>
     Friend Shared Sub Dialog(title As String, path As String)
         Dim d = Program.Window(title)
-        Program.Xdo("search", "--name", "^" & title & "$", "windowfocus", "--sync")
+        Program.Xdo("search", "--onlyvisible", "--maxdepth", 1, "--name", "^" & title & "$", "windowfocus", "--sync")
         Program.Type(path)
         Program.Press(d, "Return")
     End Sub

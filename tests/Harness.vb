@@ -169,9 +169,9 @@ Public Class Program
     ''' <summary>Gives a window the keyboard focus, presses keys on it and waits for it to close.</summary>
     Public Shared Sub Press(w As Form, ParamArray keyNames() As Object)
         Dim title = CStr(w.Invoke(Function() w.Text))
-        Xdo("search", "--name", "^" & title & "$", "windowfocus", "--sync")
+        Xdo("search", "--onlyvisible", "--maxdepth", 1, "--name", "^" & title & "$", "windowfocus", "--sync")
         Xdo("key", "--delay", 100, keyNames)
-        WaitFor(Function() Xdo("search", "--onlyvisible", "--name", "^" & title & "$") = "", "the window """ & title & """ to close")
+        WaitFor(Function() Xdo("search", "--onlyvisible", "--maxdepth", 1, "--name", "^" & title & "$") = "", "the window """ & title & """ to close")
     End Sub
 
     ''' <summary>Closes the program as a user would close its window, and waits for it to end.</summary>
