@@ -50,4 +50,12 @@ Public Class StartTests
             Assert.Equal("ann smith|acme|BelvaRen SAMlite", app.Ui(Function() app.Form.RegName & "|" & app.Form.RegCompany & "|" & app.Form.Text))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TheHelpDocumentsLieBesideTheProgram()
+        Dim folder = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(FenriNix.Main).Assembly.Location), "help")
+        For Each name In {"ELRANO SAM Quick Start Guide.pdf", "index.htm", "indexsun.htm"}
+            Assert.True(IO.File.Exists(IO.Path.Combine(folder, name)), name)
+        Next
+    End Sub
 End Class
