@@ -53,9 +53,12 @@ Public Class Program
     End Function
 
     ''' <summary>Clicks the middle of a control with the mouse.</summary>
-    Public Sub Click(c As Control, Optional button As Integer = 1)
-        Dim p As Point = Ui(Function() c.PointToScreen(New Point(c.Width \ 2, c.Height \ 2)))
-        Xdo("mousemove", p.X, p.Y, "click", button)
+    Public Sub Click(c As Control)
+        ClickAt(Ui(Function() c.PointToScreen(New Point(c.Width \ 2, c.Height \ 2))))
+    End Sub
+
+    Private Shared Sub ClickAt(p As Point)
+        Xdo("mousemove", p.X, p.Y, "click", 1)
         Thread.Sleep(300)
     End Sub
 
@@ -71,7 +74,7 @@ Public Class Program
         ' Under Mono the first click scans but leaves the list closed: a user clicks again.
         For attempt = 1 To 3
             Dim before = scans
-            Xdo("mousemove", p.X, p.Y, "click", 1)
+            ClickAt(p)
             WaitFor(Function() scans > before, "the scan to end", 60)
             Thread.Sleep(500)
             If Ui(Function() combo.DroppedDown) Then Exit For
@@ -83,9 +86,8 @@ Public Class Program
     ''' <summary>Clicks an entry of the open Select Port list.</summary>
     Public Sub Choose(index As Integer)
         Dim combo = Form.PortComboBox
-        Dim p As Point = Ui(Function() combo.PointToScreen(New Point(combo.Width \ 2, combo.Height + combo.ItemHeight * index + combo.ItemHeight \ 2 + 2)))
-        Xdo("mousemove", p.X, p.Y, "click", 1)
-        Thread.Sleep(500)
+        ClickAt(Ui(Function() combo.PointToScreen(New Point(combo.Width \ 2, combo.Height + combo.ItemHeight * index + combo.ItemHeight \ 2 + 2))))
+        Thread.Sleep(200)
     End Sub
 
     ''' <summary>Waits until the LCD shows these two lines, joined by "|".</summary>
