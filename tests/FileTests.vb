@@ -29,9 +29,7 @@ Public Class FileTests
             Dim f = app.Form
             Program.WaitFor(Function() app.Ui(Function() f.LabelPLsource.Text) <> "Source:", "the labels")
             Assert.Equal({"Version=v2.10", "Gain=50 %", "Ramp Up=15 x0.1 s"}, app.List())
-            Assert.Equal("Device: SAM-100|Version: v2.10|Source: File ..\good.wtf",
-                         app.Ui(Function() f.LabelPLDevice.Text & "|" & f.LabelPLversion.Text & "|" & f.LabelPLsource.Text))
-            Assert.True(app.Ui(Function() f.PLWriteButton.Enabled And f.PLSaveButton.Enabled And f.PLPrintButton.Enabled))
+            app.AssertListHeader("Device: SAM-100|Version: v2.10|Source: File ..\good.wtf")
         End Using
     End Sub
 

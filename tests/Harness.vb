@@ -108,6 +108,16 @@ Public Class Program
         Return Ui(Function() Form.ParameterListView.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(0).Text & "=" & i.SubItems(1).Text).ToArray())
     End Function
 
+    ''' <summary>
+    ''' Asserts the list's Device, Version and Source labels, joined by "|", and that Write, Save and Print
+    ''' are enabled, as they are once a list has been read or opened.
+    ''' </summary>
+    Public Sub AssertListHeader(expected As String)
+        Dim f = Form
+        Assert.Equal(expected, Ui(Function() f.LabelPLDevice.Text & "|" & f.LabelPLversion.Text & "|" & f.LabelPLsource.Text))
+        Assert.True(Ui(Function() f.PLWriteButton.Enabled And f.PLSaveButton.Enabled And f.PLPrintButton.Enabled))
+    End Sub
+
     ''' <summary>Types keys into the window under the mouse, e.g. Keys("Down", "Return").</summary>
     Public Shared Sub Keys(ParamArray names() As Object)
         Xdo("key", "--delay", 100, names)

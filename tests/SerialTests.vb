@@ -53,10 +53,7 @@ Public Class SerialTests
         Using c As New Controller("COM3", "SAM-100", commVersion), app = Connect()
             Read(app)
             Assert.Equal(Settings, app.List())
-            Dim f = app.Form
-            Assert.Equal("Device: SAM-100|Version: v2.10|Source: SAM-100 on COM3",
-                         app.Ui(Function() f.LabelPLDevice.Text & "|" & f.LabelPLversion.Text & "|" & f.LabelPLsource.Text))
-            Assert.True(app.Ui(Function() f.PLWriteButton.Enabled And f.PLSaveButton.Enabled And f.PLPrintButton.Enabled))
+            app.AssertListHeader("Device: SAM-100|Version: v2.10|Source: SAM-100 on COM3")
         End Using
     End Sub
 
