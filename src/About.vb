@@ -74,7 +74,7 @@ Friend Class About
 				LabelTitle.Text = "BelvaRen Controls SAMpro"
 			End If
 			
-			' Any level above Evaluation counts as registered; an empty RegName omits the name.
+			' Any level above Lite counts as registered; an empty RegName omits the name.
 			If My.Forms.Main.RegistrationLevel > Main.RegistrationType.Lite Then
 				If Not My.Forms.Main.RegName = "" Then
 					RegInfo.Text = "Registered to " & My.Forms.Main.RegName

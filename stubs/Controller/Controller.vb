@@ -36,7 +36,7 @@ Module Controller
                             Values(i) = Convert.ToInt32(lines(i), 16)
                         Next
                         writeFrame = Nothing
-                        Send(Chr(12) & "     WRITE" & vbCr & vbLf & "    COMPLETE" & vbCr)
+                        Port.Write(Chr(12) & "     WRITE" & vbCr & vbLf & "    COMPLETE" & vbCr)
                     Else
                         writeFrame.Append(c)
                     End If
@@ -64,7 +64,7 @@ Module Controller
                         For Each v In Values
                             hex.Add(v.ToString("X2"))
                         Next
-                        Send(deviceCode & vbCr & FirmwareVersion & vbCr & commVersion & vbCr & Chr(2) & String.Join(vbCr, hex) & Chr(3))
+                        Port.Write(deviceCode & vbCr & FirmwareVersion & vbCr & commVersion & vbCr & Chr(2) & String.Join(vbCr, hex) & Chr(3))
                         ShowScreen()
                     Case "W"c
                         writeFrame = New Text.StringBuilder()
@@ -75,13 +75,9 @@ Module Controller
 
     Private Sub ShowScreen()
         If Screen = 0 Then
-            Send(Chr(12) & "Version" & vbCr & vbLf & FirmwareVersion & vbCr)
+            Port.Write(Chr(12) & "Version" & vbCr & vbLf & FirmwareVersion & vbCr)
         Else
-            Send(Chr(12) & Names(Screen - 1) & vbCr & vbLf & If(Unlocked, "*", "") & Values(Screen - 1) & " " & Units(Screen - 1) & vbCr)
+            Port.Write(Chr(12) & Names(Screen - 1) & vbCr & vbLf & If(Unlocked, "*", "") & Values(Screen - 1) & " " & Units(Screen - 1) & vbCr)
         End If
-    End Sub
-
-    Private Sub Send(text As String)
-        Port.Write(text)
     End Sub
 End Module
