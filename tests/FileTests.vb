@@ -8,7 +8,7 @@ Public Class FileTests
     ''' <summary>Types a path into the open file dialog with this title and presses Return.</summary>
     Friend Shared Sub Dialog(title As String, path As String)
         Dim d = Program.Window(title)
-        Program.Xdo("search", "--onlyvisible", "--maxdepth", 1, "--name", "^" & title & "$", "windowfocus", "--sync")
+        Program.Focus(title)
         Program.Type(path)
         Program.Press(d, "Return")
     End Sub
@@ -38,8 +38,7 @@ Public Class FileTests
         Program.Reset()
         IO.File.WriteAllText(IO.Path.Combine(Program.Folder, "other.wtf"), GoodFile.Replace("BelvaRen Settings", "Other Settings"))
         Using app As New Program()
-            app.Click(app.Form.PLOpenButton)
-            Dialog("Open", IO.Path.Combine(Program.Folder, "other.wtf"))
+            Open(app, "other.wtf")
             Assert.Equal("The selected file is not the correct format.", Program.Answer("File Open Failure"))
             app.WaitForLcd("FILE OPEN|FAILED")
             app.Click(app.Form.PLOpenButton)

@@ -178,11 +178,16 @@ Public Class Program
         Return text
     End Function
 
+    ''' <summary>Gives the shown top-level window with this title the keyboard focus.</summary>
+    Public Shared Sub Focus(title As String)
+        Xdo("search", "--onlyvisible", "--maxdepth", 1, "--name", "^" & title & "$", "windowfocus", "--sync")
+    End Sub
+
     ''' <summary>Gives a window the keyboard focus, presses keys on it and waits for it to close.</summary>
     Public Shared Sub Press(w As Form, ParamArray keyNames() As Object)
         Dim title = CStr(w.Invoke(Function() w.Text))
-        Xdo("search", "--onlyvisible", "--maxdepth", 1, "--name", "^" & title & "$", "windowfocus", "--sync")
-        Xdo("key", "--delay", 100, keyNames)
+        Focus(title)
+        Keys(keyNames)
         WaitFor(Function() Xdo("search", "--onlyvisible", "--maxdepth", 1, "--name", "^" & title & "$") = "", "the window """ & title & """ to close")
     End Sub
 
