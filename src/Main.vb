@@ -313,11 +313,11 @@ Public Class Main
                     ' tick that brings data, so the device is not sent keys in the middle of a
                     ' screen it is still drawing.
                     If Not NextCommand.Equals("") Then  'if there is something in the Write variable
-                        If NextCommand.Length > 2 Then
-                            ' A command sent during a receive burst loses its first two
-                            ' characters: "U^-" goes out as "-", "U^W…" as "W…", and "U^AU^C" as
-                            ' "AU^C". Commands of two characters or fewer go out unchanged. When
-                            ' the line is quiet (the other branch), the full string is written.
+                        If NextCommand.StartsWith("U^") Then
+                            ' A command sent during a receive burst loses its "U^" prefix: "U^-"
+                            ' goes out as "-", "U^W…" as "W…", and "U^AU^C" as "AU^C". Other
+                            ' commands, such as "~W…", go out unchanged. When the line is quiet
+                            ' (the other branch), the full string is written.
                             NextCommand = NextCommand.Substring(2)
                         End If
                         Try
@@ -438,8 +438,8 @@ Public Class Main
                                     ReadTime = 0
                                 Else
                                     NextCommand = "U^-"
+                                    ReadSearchIndex += 1
                                 End If
-                                ReadSearchIndex += 1
                                 ReadSearchTemp = ""
                             End If
                         ElseIf ReadStatus = ReadStatusType.ReadDeviceCode Then
@@ -701,8 +701,8 @@ Public Class Main
                     ReadyForRead = False
                     TimeSinceLastTX = 0
                     Watchdog = 0
-                    ' Watchdog restarts each time "-" is resent, so a port that keeps sending
-                    ' keeps the wait going. The port counts as ready after three quiet ticks.
+                    ' "-" is resent every six ticks. The port counts as ready after three quiet
+                    ' ticks; a port that keeps sending ends the wait after MaxPorts ticks, not ready.
                     While Watchdog < MaxPorts And Not ReadyForRead
                         If TimeSinceLastRX > 2 Then
                             ReadyForRead = True
@@ -711,7 +711,6 @@ Public Class Main
                             NextCommand = "-"
                             TimeSinceLastTX = 0
                             TimeSinceLastRX = 0
-                            Watchdog = 0
                         End If
                     End While
                     ScanDeviceCode = "Unknown"
@@ -775,7 +774,7 @@ Public Class Main
     Private Sub Main_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' The comm timer is stopped before the port closes, so no further tick reads from the
         ' port.
-        CommTimer.Change(0, Threading.Timeout.Infinite)
+        CommTimer.Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
         CommTimer.Dispose()
         If Brand = BrandType.BelvaRen Then
             ' Empty values are not written, so a value already stored in the registry is kept.
@@ -791,15 +790,15 @@ Public Class Main
             If IniFolder <> "" Then
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\BelvaRen", "IniFolder", IniFolder)
             End If
-            If SerialPort1.PortName <> "" Then
-                My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\BelvaRen", "Port", SerialPort1.PortName)
+            If CurrentPortSettings.ComPort <> "" Then
+                My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\BelvaRen", "Port", CurrentPortSettings.ComPort)
             End If
         Else
             If IniFolder <> "" Then
                 My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\DrareFen", "IniFolder", IniFolder)
             End If
-            If SerialPort1.PortName <> "" Then
-                My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\DrareFen", "Port", SerialPort1.PortName)
+            If CurrentPortSettings.ComPort <> "" Then
+                My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\DrareFen", "Port", CurrentPortSettings.ComPort)
             End If
         End If
         If SerialPort1.IsOpen Then
@@ -936,6 +935,8 @@ Public Class Main
         PortComboBox.Refresh()
         PortConnected = False
         PortScan()
+        ' The scan rebuilds the lists, so the chosen port gets its new index, or -1 when it is gone.
+        If SelectedPortIndex > -1 Then SelectedPortIndex = Array.IndexOf(ComPort, CurrentPortSettings.ComPort)
         Cursor = Cursors.Default
     End Sub
 
@@ -945,7 +946,7 @@ Public Class Main
         Catch ex As Exception
 
         End Try
-        If PortComboBox.SelectedIndex > -1 Then  'disabled option has index of -1, so we have clicked on an selectable option
+        If PortComboBox.SelectedIndex > -1 And PortComboBox.SelectedIndex < ComPort.Length Then  'disabled option has index of -1 and "No Ports" has no port, so we have clicked on an selectable option
             ' An entry marked "In Use" cannot be selected. The previous valid selection is
             ' restored, or the combo is reset when there is none.
             If PortNames(PortComboBox.SelectedIndex).Contains("In Use") Then

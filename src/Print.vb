@@ -224,6 +224,7 @@ Public Class Print
         numberOfPages = CInt(Math.Ceiling((Main.ParameterListView.Items.Count) / NumberOfEntriesPerPage))
 
         ppd.ShowDialog()
+        ppd.Dispose()
 
     End Sub
     ''' <summary>

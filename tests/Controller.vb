@@ -6,9 +6,9 @@ Public Class Controller
 
     Private ReadOnly Script As Process
 
-    Public Sub New(name As String, Optional deviceCode As String = "SAM-100", Optional commVersion As String = "c1.0")
+    Public Sub New(name As String, Optional deviceCode As String = "SAM-100", Optional commVersion As String = "c1.0", Optional versionTitle As String = "Version")
         Dim path = IO.Path.GetFullPath(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Controller).Assembly.Location), "../../../../stubs/controller"))
-        Script = Process.Start(New ProcessStartInfo("bash", String.Join(" ", """" & path & """", name, deviceCode, commVersion)) With {
+        Script = Process.Start(New ProcessStartInfo("bash", String.Join(" ", """" & path & """", name, deviceCode, commVersion, versionTitle)) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Program.Folder})
         Dim ready = Script.StandardOutput.ReadLineAsync()
         If Not ready.Wait(60000) OrElse ready.Result <> "ready" Then Throw New TimeoutException("The controller on " & name & " did not start.")

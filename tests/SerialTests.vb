@@ -21,10 +21,45 @@ Public Class SerialTests
         Program.Reset()
         IO.File.WriteAllText(IO.Path.Combine(Program.Folder, "not-a-port"), "")
         Process.Start("ln", "-s not-a-port " & IO.Path.Combine(Program.Folder, "COM9")).WaitForExit()
-        Using c3 As New Controller("COM3"), c4 As New Controller("COM4", "PV-200", "p2.0"), app As New Program()
-            Assert.Equal({"SAM-100 on COM3", "PV-200 on COM4", "COM9 Is In Use"}, app.Scan())
-            app.Choose(2)
-            Assert.Equal("The selected port is already in use.  Please select a different port.", Program.Answer("Port In Use"))
+        ' COM2 is a device that never stops sending: the scan names it Unknown and goes on.
+        IO.File.WriteAllText(IO.Path.Combine(Program.Folder, "stream.sh"), "while printf '\fRunning\r\n50 %%\r' 2>/dev/null; do sleep 0.05; done")
+        Dim stream = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=COM2 ""SYSTEM:sh stream.sh""") With {.WorkingDirectory = Program.Folder, .UseShellExecute = False})
+        Try
+            Program.WaitFor(Function() IO.File.Exists(IO.Path.Combine(Program.Folder, "COM2")), "COM2")
+            Using c3 As New Controller("COM3"), c4 As New Controller("COM4", "PV-200", "p2.0"), app As New Program()
+                Assert.Equal({"Unknown on COM2", "SAM-100 on COM3", "PV-200 on COM4", "COM9 Is In Use"}, app.Scan())
+                app.Choose(3)
+                Assert.Equal("The selected port is already in use.  Please select a different port.", Program.Answer("Port In Use"))
+            End Using
+        Finally
+            stream.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingNoPortsLeavesTheProgramWithoutAPort()
+        Program.Reset()
+        Using app As New Program()
+            Assert.Equal({"No Ports"}, app.Scan())
+            app.Choose(0)
+            app.Click(app.Form.PLReadButton)
+            Assert.Equal("Device is not connected.", Program.Answer("Read Error"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ARescanWithoutAChoiceKeepsTheChosenPortWhenAnotherIsUnplugged()
+        Program.Reset()
+        Using c3 As New Controller("COM3"), c4 As New Controller("COM4"), app As New Program()
+            app.Scan()
+            app.Choose(1)
+            app.WaitForLcd("Version|v2.10")
+            c3.Dispose()
+            Assert.Equal({"SAM-100 on COM4"}, app.Scan())
+            Program.Keys("Escape")
+            Program.WaitFor(Function() app.Ui(Function() app.Form.PortComboBox.Text) = "SAM-100 on COM4", "COM4 to be chosen again")
+            app.Click(app.Form.DownButton)
+            app.WaitForLcd("Gain|50 %")
         End Using
     End Sub
 
@@ -54,6 +89,19 @@ Public Class SerialTests
             Read(app)
             Assert.Equal(Settings, app.List())
             app.AssertListHeader("Device: SAM-100|Version: v2.10|Source: SAM-100 on COM3")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ASecondReadFindsTheTopOfAListWithoutAVersionScreen()
+        Program.Reset()
+        Using c3 As New Controller("COM3"), c4 As New Controller("COM4", versionTitle:="Firmware"), app = Connect()
+            Read(app)
+            app.Scan()
+            app.Choose(1)
+            app.WaitForLcd("Firmware|v2.10")
+            Read(app)
+            Assert.Equal({"Dither=100 Hz", "Firmware=v2.10", "Gain=50 %", "Ramp Up=15 x0.1 s", "Ramp Down=20 x0.1 s", "Deadband=5 %"}, app.List())
         End Using
     End Sub
 

@@ -1,5 +1,6 @@
 ' Controller stand-in: a controller with a two-line LCD and a menu of settings, on a serial line.
-' Usage: Controller.exe PORT DEVICE-CODE COMM-VERSION (stubs/controller starts it on a COM name).
+' Usage: Controller.exe PORT DEVICE-CODE COMM-VERSION VERSION-TITLE (stubs/controller starts it on a
+' COM name). VERSION-TITLE is the first line of the firmware version screen.
 ' Its protocol is the one that the program's Main.vb sends and parses:
 '   a screen is FF, line 1, CR, LF, line 2, CR; the prefixes "U^" and "~" are ignored;
 '   "+" and "-" move up and down the menu, or change the shown setting while it is unlocked;
@@ -13,12 +14,14 @@ Module Controller
     Private ReadOnly Names() As String = {"Gain", "Ramp Up", "Ramp Down", "Deadband", "Dither"}
     Private ReadOnly Units() As String = {"%", "x0.1 s", "x0.1 s", "%", "Hz"}
     Private ReadOnly Values() As Integer = {50, 15, 20, 5, 100}
+    Private VersionTitle As String
     Private Screen As Integer   ' 0 is the Version screen, n is setting n - 1
     Private Unlocked As Boolean
     Private Port As IO.Ports.SerialPort
 
     Sub Main(args() As String)
         Dim deviceCode = args(1), commVersion = args(2)
+        VersionTitle = args(3)
         Port = New IO.Ports.SerialPort(args(0), 2400)
         Port.Open()
         Console.WriteLine("ready")
@@ -75,7 +78,7 @@ Module Controller
 
     Private Sub ShowScreen()
         If Screen = 0 Then
-            Port.Write(Chr(12) & "Version" & vbCr & vbLf & FirmwareVersion & vbCr)
+            Port.Write(Chr(12) & VersionTitle & vbCr & vbLf & FirmwareVersion & vbCr)
         Else
             Port.Write(Chr(12) & Names(Screen - 1) & vbCr & vbLf & If(Unlocked, "*", "") & Values(Screen - 1) & " " & Units(Screen - 1) & vbCr)
         End If
