@@ -2,11 +2,11 @@ Public Class SerialTests
 
     Private Shared ReadOnly Settings() As String = {"Version=v2.10", "Gain=50 %", "Ramp Up=15 x0.1 s", "Ramp Down=20 x0.1 s", "Deadband=5 %", "Dither=100 Hz"}
 
-    ''' <summary>Starts the program, scans and chooses the first port.</summary>
-    Private Shared Function Connect() As Program
+    ''' <summary>Starts the program, scans and chooses the port at this index, the first by default.</summary>
+    Private Shared Function Connect(Optional index As Integer = 0) As Program
         Dim app As New Program()
         app.Scan()
-        app.Choose(0)
+        app.Choose(index)
         app.WaitForLcd("Version|v2.10")
         Return app
     End Function
@@ -50,10 +50,7 @@ Public Class SerialTests
     <Fact>
     Public Sub ARescanWithoutAChoiceKeepsTheChosenPortWhenAnotherIsUnplugged()
         Program.Reset()
-        Using c3 As New Controller("COM3"), c4 As New Controller("COM4"), app As New Program()
-            app.Scan()
-            app.Choose(1)
-            app.WaitForLcd("Version|v2.10")
+        Using c3 As New Controller("COM3"), c4 As New Controller("COM4"), app = Connect(1)
             c3.Dispose()
             Assert.Equal({"SAM-100 on COM4"}, app.Scan())
             Program.Keys("Escape")
