@@ -11,9 +11,9 @@ Public Class Main
     Public CommTimer As System.Threading.Timer 'this makes up the CommTimes routine 
     Public CTime As Integer
     Public Watchdog As Integer
-    Private pop As Graphics = Me.CreateGraphics()
-    Private ScaleX As Single = pop.DpiX / 96
-    Private ScaleY As Single = pop.DpiY / 96
+    Private FormGraphics As Graphics = Me.CreateGraphics()
+    Private ScaleX As Single = FormGraphics.DpiX / 96
+    Private ScaleY As Single = FormGraphics.DpiY / 96
     Private Const MaxPorts As Integer = 20
     Private CurrentPortSettings As StructPortSettings
     ''' <summary>

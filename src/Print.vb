@@ -46,7 +46,7 @@ Public Class Print
             pen1.LineJoin = Drawing2D.LineJoin.Bevel
 
             ' Define brushes
-            Dim bool1 As New SolidBrush(Color.Black)
+            Dim brush1 As New SolidBrush(Color.Black)
 
 
             ' Define font params, styles, and brushes
@@ -113,41 +113,41 @@ Public Class Print
             If Main.Brand = Main.BrandType.BelvaRen Then
                 WOLogo = New Bitmap(My.Resources.BelvaRen_Logo_Color_on_White_no_Arrows)
                 g.DrawImage(WOLogo, 25, 25, 100, 72)
-                g.DrawString(strCompany, fontheader, bool1, 130, 28)
-                g.DrawString(strAddress1, fontheader, bool1, 130, 45)
-                g.DrawString(strAddress2, fontheader, bool1, 130, 62)
-                g.DrawString(strSite, fontheader, bool1, 130, 78)
+                g.DrawString(strCompany, fontheader, brush1, 130, 28)
+                g.DrawString(strAddress1, fontheader, brush1, 130, 45)
+                g.DrawString(strAddress2, fontheader, brush1, 130, 62)
+                g.DrawString(strSite, fontheader, brush1, 130, 78)
             ElseIf Main.Brand = Main.BrandType.Sun Then
                 WOLogo = New Bitmap(My.Resources.Sun_Logo_80x80)
                 g.DrawImage(WOLogo, 25, 25, 72, 72)
-                g.DrawString(strCompany, fontheader, bool1, 105, 28)
-                g.DrawString(strAddress1, fontheader, bool1, 105, 45)
-                g.DrawString(strAddress2, fontheader, bool1, 105, 62)
-                g.DrawString(strSite, fontheader, bool1, 105, 78)
+                g.DrawString(strCompany, fontheader, brush1, 105, 28)
+                g.DrawString(strAddress1, fontheader, brush1, 105, 45)
+                g.DrawString(strAddress2, fontheader, brush1, 105, 62)
+                g.DrawString(strSite, fontheader, brush1, 105, 78)
             ElseIf Main.Brand = Main.BrandType.ELRANO Or Main.Brand = Main.BrandType.HCTlite Then
                 WOLogo = New Bitmap(My.Resources.hctlogo_80x84)
                 g.DrawImage(WOLogo, 25, 25, 72, 72)
-                g.DrawString(strCompany, fontheader, bool1, 105, 28)
-                g.DrawString(strAddress1, fontheader, bool1, 105, 45)
-                g.DrawString(strAddress2, fontheader, bool1, 105, 62)
-                g.DrawString(strSite, fontheader, bool1, 105, 78)
+                g.DrawString(strCompany, fontheader, brush1, 105, 28)
+                g.DrawString(strAddress1, fontheader, brush1, 105, 45)
+                g.DrawString(strAddress2, fontheader, brush1, 105, 62)
+                g.DrawString(strSite, fontheader, brush1, 105, 78)
             End If
 
             ' Print Strings
-            g.DrawString("Title: " + PrintTitleTextBox.Text, fontheader, bool1, 322, 22)
-            g.DrawString("Device: " + Main.DeviceCode, fontheader, bool1, 322, 42)
-            g.DrawString("Firmware Version: " + Main.DeviceVersion, fontheader, bool1, 322, 62)
-            g.DrawString(Main.PLHeaderSourceToolTip, fontheader, bool1, 322, 82)
+            g.DrawString("Title: " + PrintTitleTextBox.Text, fontheader, brush1, 322, 22)
+            g.DrawString("Device: " + Main.DeviceCode, fontheader, brush1, 322, 42)
+            g.DrawString("Firmware Version: " + Main.DeviceVersion, fontheader, brush1, 322, 62)
+            g.DrawString(Main.PLHeaderSourceToolTip, fontheader, brush1, 322, 82)
 
 
-            g.DrawString("Company: " + PrintCompanyTextBox.Text, fontheader, bool1, 552, 22)
-            g.DrawString("User: " + PrintUserTextBox.Text, fontheader, bool1, 552, 42)
-            g.DrawString("Date: " + PrintDateTextBox.Text, fontheader, bool1, 552, 62)
+            g.DrawString("Company: " + PrintCompanyTextBox.Text, fontheader, brush1, 552, 22)
+            g.DrawString("User: " + PrintUserTextBox.Text, fontheader, brush1, 552, 42)
+            g.DrawString("Date: " + PrintDateTextBox.Text, fontheader, brush1, 552, 62)
 
-            g.DrawString(strPageHeading, fontHeadBold, bool1, 285, 135)
+            g.DrawString(strPageHeading, fontHeadBold, brush1, 285, 135)
 
-            g.DrawString(strPageColParameter, fontHead, bool1, 195, 173)
-            g.DrawString(strPageColValue, fontHead, bool1, 415, 173)
+            g.DrawString(strPageColParameter, fontHead, brush1, 195, 173)
+            g.DrawString(strPageColValue, fontHead, brush1, 415, 173)
 
             ' The table columns run 180 to 400 (parameter) and 400 to 620 (value). The outer
             ' borders use the 2-wide pen and the divider uses the 1-wide pen.
@@ -163,8 +163,8 @@ Public Class Print
             Do
                 ' SubItems(0) is the parameter and SubItems(1) is the value. Only spaces are
                 ' trimmed.
-                g.DrawString(Main.ParameterListView.Items(dataIndex).SubItems(0).Text.Trim(" "c), fontSubhead, bool1, 195, lineX + 6)
-                g.DrawString(Main.ParameterListView.Items(dataIndex).SubItems(1).Text.Trim(" "c), fontSubhead, bool1, 415, lineX + 6)
+                g.DrawString(Main.ParameterListView.Items(dataIndex).SubItems(0).Text.Trim(" "c), fontSubhead, brush1, 195, lineX + 6)
+                g.DrawString(Main.ParameterListView.Items(dataIndex).SubItems(1).Text.Trim(" "c), fontSubhead, brush1, 415, lineX + 6)
 
                 g.DrawLine(pen2, 180, lineX, 620, lineX)
                 g.DrawLine(pen1, 180, lineX, 180, lineX + 30)
@@ -175,7 +175,7 @@ Public Class Print
             Loop Until dataIndex Mod NumberOfEntriesPerPage = 0 Or dataIndex = Main.ParameterListView.Items.Count
 
             g.DrawLine(pen1, 180, lineX, 620, lineX)
-            g.DrawString("Page " & pageNumber & " of " & numberOfPages, fontheader, bool1, 360, 1000)
+            g.DrawString("Page " & pageNumber & " of " & numberOfPages, fontheader, brush1, 360, 1000)
 
             ' This is only correct while the loop's stop condition and numberOfPages use the same
             ' per-page count.
@@ -233,12 +233,12 @@ Public Class Print
     ''' </summary>
     Public Function print() As Boolean
 
-        Dim er As New PrintPreviewDialog
+        Dim ppd As New PrintPreviewDialog
         Dim linecount As Integer = 0
         linecount = Main.ParameterListView.Items.Count
 
         Try
-            er.Document = PrintDocument1
+            ppd.Document = PrintDocument1
 
             Dim pd As New PrintDialog()
             pd.Document = PrintDocument1
@@ -257,16 +257,16 @@ Public Class Print
 
     End Function
     Public Function printPreview() As Boolean
-        Dim sp As New PrintPreviewDialog
+        Dim ppd As New PrintPreviewDialog
         Dim linecount As Integer = 0
         linecount = Main.ParameterListView.Items.Count
 
-        sp.Document = PrintDocument1
+        ppd.Document = PrintDocument1
 
         ' Set before the dialog opens, because rendering the preview already calls PrintPage.
         numberOfPages = CInt(Math.Ceiling(linecount / (NumberOfEntriesPerPage)))
 
-        If sp.ShowDialog() = DialogResult.OK Then
+        If ppd.ShowDialog() = DialogResult.OK Then
             PrintDocument1.Print()
             Return True
         End If
