@@ -249,7 +249,7 @@ Public Class Main
             Watchdog = 0
             ' Waits for the timer to finish the identify read: ETX, the scan fallback, or about 10
             ' s by Watchdog.
-            While ReadStatus > 0
+            While ReadStatus > ReadStatusType.NotReading
                 If Watchdog > 100 Then
                     ReadStatus = ReadStatusType.NotReading
                 End If
@@ -621,7 +621,7 @@ Public Class Main
         Else
             WriteTime = 0
         End If
-    End Sub  ' End of Command timer handler 3
+    End Sub  ' End of Command timer handler
 
     Private Sub UIDisplayUpdate(ByVal line As Integer, ByVal str As String)
         UIDisplayListBox.Items(line) = str
@@ -662,7 +662,6 @@ Public Class Main
 
     Private Sub PortScan()
         Dim i As Integer = 0
-        Dim LastWatchdog As Integer
         ' While PortScanRead is set, the timer writes into the Scan* fields and stores no hex
         ' data.
         PortScanRead = True
@@ -728,14 +727,11 @@ Public Class Main
                         NextCommand = "U^R"
                         Watchdog = 0
                         StartTime = Now
-                        While ReadStatus > 0
+                        While ReadStatus > ReadStatusType.NotReading
                             ' Each port's identify read is bounded by the wall clock, at more than
                             ' one whole second, rather than by ticks.
                             If DateDiff(DateInterval.Second, StartTime, Now) > 1 Then
                                 ReadStatus = ReadStatusType.NotReading
-                            End If
-                            If LastWatchdog <> Watchdog Then
-                                LastWatchdog = Watchdog
                             End If
                         End While
                     End If
